@@ -90,7 +90,7 @@ Public Class UpdateService
 
             ' Network errors, error status codes and the timeout throw to the caller; JSON "null"
             ' yields Nothing.
-            Dim json As String = Await http.GetStringAsync(UpdateJsonUrl)
+            Dim json As String = Await http.GetStringAsync(If(Environment.GetEnvironmentVariable("NBT_UPDATE_URL"), UpdateJsonUrl))
 
             Dim options As New JsonSerializerOptions() With {
                 .PropertyNameCaseInsensitive = True

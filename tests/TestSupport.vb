@@ -1,0 +1,68 @@
+Imports System.Net
+Imports System.Net.Sockets
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Points the per-user folders (options, storage, registry) of the test run at a temporary folder,
+''' so that no test touches the user's own data, and finds the stand-ins in stubs/.
+''' </summary>
+Friend Module TestSupport
+
+    Private ReadOnly _home As String = CreateTestHome()
+
+    Private Function CreateTestHome() As String
+        Dim folder = Path.Combine(Path.GetTempPath(), "nbt-tests-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(folder, "config"))
+        Return folder
+    End Function
+
+    ''' <summary>Removes the options file and the storage folder, so the next test starts fresh.</summary>
+    Public Sub ResetUserData()
+        If Directory.Exists(AppOptions.DefaultStorageFolder) Then
+            Directory.Delete(AppOptions.DefaultStorageFolder, True)
+        End If
+    End Sub
+
+    Public ReadOnly Property RepositoryRoot As String
+        Get
+            Dim folder = AppDomain.CurrentDomain.BaseDirectory
+            While folder IsNot Nothing AndAlso Not Directory.Exists(Path.Combine(folder, "stubs"))
+                folder = Path.GetDirectoryName(folder.TrimEnd(Path.DirectorySeparatorChar))
+            End While
+            Return folder
+        End Get
+    End Property
+
+    ''' <summary>Starts the update server's stand-in (python3 -m http.server on 127.0.0.1).</summary>
+    Public Function StartUpdateServer() As Process
+        Dim listener As New TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        Dim port = CType(listener.LocalEndpoint, IPEndPoint).Port
+        listener.Stop()
+
+        Dim server = Process.Start(New ProcessStartInfo("python3",
+            "-m http.server --bind 127.0.0.1 " & port & " --directory " & Path.Combine(RepositoryRoot, "stubs", "update")) With {
+            .UseShellExecute = False,
+            .RedirectStandardError = True,
+            .RedirectStandardOutput = True
+        })
+
+        Dim deadline = DateTime.Now.AddSeconds(15)
+        Do
+            Try
+                Using client As New TcpClient("127.0.0.1", port)
+                End Using
+                Exit Do
+            Catch ex As SocketException
+                If DateTime.Now > deadline Then Throw
+                Threading.Thread.Sleep(100)
+            End Try
+        Loop
+
+        Environment.SetEnvironmentVariable("NBT_UPDATE_URL", "http://127.0.0.1:" & port & "/update.json")
+        Return server
+    End Function
+
+End Module
