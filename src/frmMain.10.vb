@@ -274,7 +274,23 @@ Partial Public Class frmMain
             Directory.CreateDirectory(HistoryFolder)
 
             Dim doc As XDocument = New XDocument(New XDeclaration("1.0", "utf-8", "yes"),
-                New XElement("AkkuSessionBackup",
+                CreateSessionSnapshotElement("AkkuSessionBackup", source))
+
+            ' Unlike the other two files, the backup goes through QueueXmlFileWrite as an
+            ' unformatted string instead of a direct Save.
+            QueueXmlFileWrite(BackupFilePath, doc.ToString(SaveOptions.DisableFormatting))
+
+        Catch ex As Exception
+        End Try
+
+    End Sub
+
+    ''' <summary>
+    ''' The session values as attributes; the backup and the history entries share them.
+    ''' </summary>
+    Private Function CreateSessionSnapshotElement(ByVal elementName As String, ByVal source As String) As XElement
+
+        Return New XElement(elementName,
                     New XAttribute("timestamp", Date.Now.ToString("o", CultureInfo.InvariantCulture)),
                     New XAttribute("source", source),
                     New XAttribute("estimatedSohPercent", If(WindowsSohPercent.HasValue, WindowsSohPercent.Value.ToString("0.0", CultureInfo.InvariantCulture), "")),
@@ -314,16 +330,8 @@ Partial Public Class frmMain
                     New XAttribute("pausedSeconds", _totalPausedSeconds.ToString(CultureInfo.InvariantCulture)),
                     New XAttribute("standbyPauseActive", _standbyPauseActive.ToString())
                 )
-            )
 
-            ' Unlike the other two files, the backup goes through QueueXmlFileWrite as an
-            ' unformatted string instead of a direct Save.
-            QueueXmlFileWrite(BackupFilePath, doc.ToString(SaveOptions.DisableFormatting))
-
-        Catch ex As Exception
-        End Try
-
-    End Sub
+    End Function
 
     ''' <summary>
     ''' The SOC is updated first so that the history and backup snapshots below record the reading

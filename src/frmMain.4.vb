@@ -391,9 +391,9 @@ Partial Public Class frmMain
         ' Strips the unit suffixes written by FormatDecimalGerman. German format is tried first
         ' ("11,8" gives 11.8), then invariant after commas become dots. The fallback applies when
         ' the label is Nothing or both attempts fail.
-        s = s.Replace("Wh", "", StringComparison.OrdinalIgnoreCase)
-        s = s.Replace("Ah", "", StringComparison.OrdinalIgnoreCase)
-        s = s.Replace("V", "", StringComparison.OrdinalIgnoreCase)
+        s = Replace(s, "Wh", "", Compare:=CompareMethod.Text)
+        s = Replace(s, "Ah", "", Compare:=CompareMethod.Text)
+        s = Replace(s, "V", "", Compare:=CompareMethod.Text)
         s = s.Trim()
 
         Dim culture As CultureInfo = CultureInfo.GetCultureInfo("de-DE")
@@ -804,6 +804,9 @@ Partial Public Class frmMain
                          End If
 
                          BeginInvoke(New Action(Sub()
+                                                    ' The reading is handed on, so the next tick may
+                                                    ' start the next one.
+                                                    _measurementBusy = False
                                                     If measurement Is Nothing Then
                                                         _pendingLatestMeasurement = Nothing
                                                         ShowNoBatteryFound()

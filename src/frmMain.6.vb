@@ -434,6 +434,7 @@ Partial Public Class frmMain
             _consumedWh = 0D
             _consumedmAh = 0D
             _chargedWh = 0D
+            _chargedmAh = 0D
             ResetLoadStatisticValues()
             _totalPausedSeconds = 0
             ' An unknown SoC is stored as -1. SaveActiveDischargeCycle then writes nothing until a

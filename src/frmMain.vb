@@ -149,10 +149,10 @@ Partial Public Class frmMain
         btnHintTabActions = CreateHintTabButton("btnHintTabActions", "Aktionen")
 
         ' These indices must match the order in which the tab pages are added below.
-        AddHandler btnHintTabHelp.Click, Sub() SelectHintTab(0)
-        AddHandler btnHintTabAging.Click, Sub() SelectHintTab(1)
-        AddHandler btnHintTabUsage.Click, Sub() SelectHintTab(2)
-        AddHandler btnHintTabActions.Click, Sub() SelectHintTab(3)
+        AddHandler btnHintTabHelp.Click, Sub() SelectHintTab(tabPageHelp)
+        AddHandler btnHintTabAging.Click, Sub() SelectHintTab(tabPageAging)
+        AddHandler btnHintTabUsage.Click, Sub() SelectHintTab(tabPageUsage)
+        AddHandler btnHintTabActions.Click, Sub() SelectHintTab(tabPageActions)
 
         pnlHintTabHeader.Controls.Add(btnHintTabHelp)
         pnlHintTabHeader.Controls.Add(btnHintTabAging)
