@@ -35,6 +35,18 @@ Friend Module TestSupport
         End Get
     End Property
 
+    ''' <summary>
+    ''' Copies the WMI stand-in's sample data (stubs/wmi/battery.xml: on battery, 76 %) to a new
+    ''' temporary file, points NBT_WMI_DATA at it and returns its path; a test edits the copy to
+    ''' change the battery state.
+    ''' </summary>
+    Public Function UseWmiDataCopy() As String
+        Dim copy = Path.Combine(_home, "wmi-" & Guid.NewGuid().ToString("N") & ".xml")
+        File.Copy(Path.Combine(RepositoryRoot, "stubs", "wmi", "battery.xml"), copy)
+        Environment.SetEnvironmentVariable("NBT_WMI_DATA", copy)
+        Return copy
+    End Function
+
     ''' <summary>Starts the update server's stand-in (python3 -m http.server on 127.0.0.1).</summary>
     Public Function StartUpdateServer() As Process
         Dim listener As New TcpListener(IPAddress.Loopback, 0)
