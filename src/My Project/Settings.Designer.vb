@@ -89,7 +89,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),
-         Global.System.Configuration.DefaultSettingValueAttribute("0")>
+         Global.System.Configuration.DefaultSettingValueAttribute("1867")>
         Public Property Form_Width() As Integer
             Get
                 Return CType(Me("Form_Width"), Integer)
@@ -101,7 +101,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),
-         Global.System.Configuration.DefaultSettingValueAttribute("0")>
+         Global.System.Configuration.DefaultSettingValueAttribute("1200")>
         Public Property Form_Height() As Integer
             Get
                 Return CType(Me("Form_Height"), Integer)
