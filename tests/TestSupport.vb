@@ -1,5 +1,6 @@
 Imports System.Net
 Imports System.Net.Sockets
+Imports System.Reflection
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
@@ -15,6 +16,28 @@ Friend Module TestSupport
         Dim folder = Path.Combine(Path.GetTempPath(), "nbt-tests-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(folder, "config"))
+        Return folder
+    End Function
+
+    ''' <summary>
+    ''' The folder that holds HKEY_CURRENT_USER for this test run, or Nothing when the registry could
+    ''' not be redirected (then no test may write to it).
+    ''' </summary>
+    Public ReadOnly RegistryFolder As String = RedirectRegistry(Path.Combine(_home, "registry"))
+
+    ''' <summary>
+    ''' Mono keeps HKEY_CURRENT_USER in files under ~/.mono/registry, with the home folder read once
+    ''' at process start, so setting HOME here would come too late. Its internal class
+    ''' Microsoft.Win32.KeyHandler takes that folder from the static field user_store, filled on the
+    ''' first registry access; setting the field before that access moves the registry of the whole
+    ''' test run into the temporary folder. The field does not exist on .NET Framework (Windows).
+    ''' </summary>
+    Private Function RedirectRegistry(folder As String) As String
+        Dim handlerType = GetType(Microsoft.Win32.RegistryKey).Assembly.GetType("Microsoft.Win32.KeyHandler")
+        Dim storeField = handlerType?.GetField("user_store", BindingFlags.Static Or BindingFlags.NonPublic)
+        If storeField Is Nothing Then Return Nothing
+
+        storeField.SetValue(Nothing, folder)
         Return folder
     End Function
 
