@@ -617,8 +617,8 @@ Partial Public Class frmPowerMessung2
         Try
             ' The series and chart area names must match the chart's defined names. Errors are
             ' ignored so a chart problem never stops the measurement.
-            Chart1.Series("Akkuspannung V").Points.AddXY(CDouble(s.Seconds), CDbl(s.VoltageV))
-            Chart1.Series("Strom A").Points.AddXY(CDouble(s.Seconds), CDbl(s.CurrentA))
+            Chart1.Series("Akkuspannung V").Points.AddXY(CDbl(s.Seconds), CDbl(s.VoltageV))
+            Chart1.Series("Strom A").Points.AddXY(CDbl(s.Seconds), CDbl(s.CurrentA))
 
             UpdateChartAxisRanges(s)
 

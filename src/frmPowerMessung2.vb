@@ -11,7 +11,7 @@ Partial Public Class frmPowerMessung2
     ''' </summary>
     Private ReadOnly _de As CultureInfo = CultureInfo.GetCultureInfo("de-DE")
     Private ReadOnly _batteryReader As New PowerBatteryReader()
-    Private ReadOnly _initialOpenFilePath As String = ""
+    Private _initialOpenFilePath As String = ""
     Private _printLineIndex As Integer = 0
     Private _brightnessChanged As Boolean = False
     Private _powerTestRunning As Boolean = False
@@ -54,8 +54,8 @@ Partial Public Class frmPowerMessung2
     ''' </summary>
     Public Sub New(powerTestFilePath As String)
         Me.New()
-        ' The field is ReadOnly, so this constructor is the only place the start-up file path can
-        ' be set.
+        ' This constructor is the only place the start-up file path is set;
+        ' OpenInitialPowerTestFileIfNeeded clears it after one attempt.
         _initialOpenFilePath = If(powerTestFilePath, "").Trim()
     End Sub
 
