@@ -79,9 +79,28 @@ Friend Module MainWindowSupport
 
     Public Function ShowMainWindow() As frmMain
         Dim window As New frmMain()
+        Threading.SynchronizationContext.SetSynchronizationContext(New WindowSynchronizationContext(window))
         window.Show()
         Return window
     End Function
+
+    ''' <summary>
+    ''' As Windows Forms does for the program, awaited work continues on the window's thread. (Mono's
+    ''' own context posts to the thread that first created a control, which a test may not be.)
+    ''' </summary>
+    Private Class WindowSynchronizationContext
+        Inherits Threading.SynchronizationContext
+
+        Private ReadOnly _window As Control
+
+        Public Sub New(window As Control)
+            _window = window
+        End Sub
+
+        Public Overrides Sub Post(callback As Threading.SendOrPostCallback, state As Object)
+            _window.BeginInvoke(callback, state)
+        End Sub
+    End Class
 
     Public Sub CloseMainWindow(window As frmMain)
         SetMember(window, "_allowRealClose", True)

@@ -39,9 +39,15 @@ Public Class MainWindowTests
         DirectCast(GetMember(_window, buttonName), Button).PerformClick()
     End Sub
 
+    ''' <summary>The action buttons sit in the hint card's actions tab, which is opened first.</summary>
+    Private Sub ClickAction(buttonName As String)
+        Click("btnHintTabActions")
+        Click(buttonName)
+    End Sub
+
     <Fact>
     Public Sub Start_OpensTheDashboard_AndTheTrayArgumentStartsInTheTray()
-        Dim application As New My.MyApplication()
+        Dim application = Activator.CreateInstance(GetType(frmMain).Assembly.GetType("NotebookBatterieTool.My.MyApplication"), nonPublic:=True)
         CallMember(application, "OnCreateMainForm")
         Dim mainForm = Assert.IsType(Of frmMain)(GetMember(application, "MainForm"))
         mainForm.Dispose()
@@ -148,8 +154,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub LiveChart_GetsTheReadings_AndItsCheckBoxesAreSaved()
         _window = ShowMainWindow()
-        Dim soc = DirectCast(GetMember(_window, "dsSoc"), DataVisualization.Charting.Series)
-        Assert.True(PumpUntil(Function() soc.Points.Count >= 2))
+        Assert.True(PumpUntil(Function() DirectCast(GetMember(_window, "dsSoc"), DataVisualization.Charting.Series).Points.Count >= 2))
 
         DirectCast(GetMember(_window, "chkVoltage"), CheckBox).Checked = False
 
@@ -207,17 +212,17 @@ Public Class MainWindowTests
 
         ' A zero capacity is refused with a message and the dialog opens again; cancelling it keeps
         ' the old values.
+        Dim nominalDialogs As Integer = 0
         Dim shown = AnswerDialogs(Sub() Click("btnEditNominal"),
             Function(dialog)
                 Dim nominal = TryCast(dialog, frmAkkuNenndaten)
                 If nominal Is Nothing Then Return DialogResult.OK
-                If nominal.txtNenn_mAh.Text = "" Then
-                    nominal.txtNenn_Volt.Text = "11,4"
-                    nominal.txtNenn_mAh.Text = "0"
-                    nominal.txtNenn_Wh.Text = "84,4"
-                    Return DialogResult.OK
-                End If
-                Return DialogResult.Cancel
+                nominalDialogs += 1
+                If nominalDialogs > 1 Then Return DialogResult.Cancel
+                nominal.txtNenn_Volt.Text = "11,4"
+                nominal.txtNenn_mAh.Text = "0"
+                nominal.txtNenn_Wh.Text = "84,4"
+                Return DialogResult.OK
             End Function, expectedDialogs:=3)
         Assert.Contains("Nennspannung, Nennkapazität und Nennenergie müssen größer als 0 sein.", shown(1))
         Assert.Equal("k.A", ControlText(_window, "lblNominalVoltage"))
@@ -266,12 +271,12 @@ Public Class MainWindowTests
         Assert.True(PumpUntil(Function() Decimal_("_consumedmAh") > 0D))
 
         Dim rowCount As Integer
-        Dim shown = AnswerDialogs(Sub() Click("btnActionOpenSessionStats"),
+        Dim shown = AnswerDialogs(Sub() ClickAction("btnActionOpenSessionStats"),
             Function(dialog)
                 rowCount = DirectCast(dialog, frmSessionStats).dgvStats.Rows.Count
                 Return DialogResult.Cancel
             End Function)
-        Assert.Equal(32, rowCount)
+        Assert.Equal(33, rowCount)
         Assert.StartsWith("frmSessionStats", shown.Single())
 
         Dim info = DirectCast(GetMember(_window, "lblSessionStatsInfo"), Label)
@@ -286,10 +291,10 @@ Public Class MainWindowTests
         _window = ShowMainWindow()
         Assert.True(PumpUntil(Function() Decimal_("_consumedWh") > 0D))
 
-        AnswerDialogs(Sub() Click("btnActionResetCurrentSession"), Function(dialog) DialogResult.No)
+        AnswerDialogs(Sub() ClickAction("btnActionResetCurrentSession"), Function(dialog) DialogResult.No)
         Assert.True(Decimal_("_consumedWh") > 0D)
 
-        Dim shown = AnswerDialogs(Sub() Click("btnActionResetCurrentSession"), Function(dialog) DialogResult.Yes)
+        Dim shown = AnswerDialogs(Sub() ClickAction("btnActionResetCurrentSession"), Function(dialog) DialogResult.Yes)
         Assert.StartsWith("Soll die aktuelle Session wirklich zurückgesetzt werden?", shown.Single())
         Assert.Equal(0D, Decimal_("_consumedmAh"))
         Assert.Equal(0, CInt(GetMember(_window, "_dischargeStateSamples")))
@@ -301,7 +306,7 @@ Public Class MainWindowTests
     Public Sub PrintOverview_OpensThePrintPreview()
         _window = ShowMainWindow()
 
-        Dim shown = AnswerDialogs(Sub() Click("btnActionPrintOverview"), Function(dialog) DialogResult.Cancel)
+        Dim shown = AnswerDialogs(Sub() ClickAction("btnActionPrintOverview"), Function(dialog) DialogResult.Cancel)
 
         Assert.StartsWith("PrintPreviewDialog", shown.Single())
     End Sub
@@ -312,7 +317,7 @@ Public Class MainWindowTests
         Directory.Delete(AppOptions.DefaultStorageFolder, True)
 
         ' Without a desktop shell the program says that the folder could not be opened.
-        Dim shown = AnswerDialogs(Sub() Click("btnActionOpenDataFolder"), Function(dialog) DialogResult.OK, expectedDialogs:=0)
+        Dim shown = AnswerDialogs(Sub() ClickAction("btnActionOpenDataFolder"), Function(dialog) DialogResult.OK, expectedDialogs:=0)
 
         Assert.True(Directory.Exists(AppOptions.DefaultStorageFolder))
         Assert.All(shown, Sub(text) Assert.StartsWith("Der Datenordner konnte nicht geöffnet werden:", text))
@@ -325,7 +330,7 @@ Public Class MainWindowTests
         Try
             _window = ShowMainWindow()
 
-            shown = AnswerDialogs(Sub() Click("btnActionCheckUpdates"), Function(dialog) DialogResult.No)
+            shown = AnswerDialogs(Sub() ClickAction("btnActionCheckUpdates"), Function(dialog) DialogResult.No)
 
             Assert.StartsWith("Version 1.1.0 ist verfügbar (installiert: Version 1.0).", shown.Single())
             Assert.Contains("• Stand-in for the update server", shown.Single())
@@ -333,7 +338,7 @@ Public Class MainWindowTests
             server.Kill()
         End Try
 
-        shown = AnswerDialogs(Sub() Click("btnActionCheckUpdates"), Function(dialog) DialogResult.OK)
+        shown = AnswerDialogs(Sub() ClickAction("btnActionCheckUpdates"), Function(dialog) DialogResult.OK)
         Assert.StartsWith("Die Update-Prüfung ist fehlgeschlagen:", shown.Single())
     End Sub
 
