@@ -5,7 +5,7 @@ Imports System.Reflection
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Points the per-user folders (options, storage, registry) of the test run at a temporary folder,
+''' Points the per-user folders (options, storage, settings, registry) of the test run at a temporary folder,
 ''' so that no test touches the user's own data, and finds the stand-ins in stubs/.
 ''' </summary>
 Friend Module TestSupport
@@ -16,6 +16,7 @@ Friend Module TestSupport
         Dim folder = Path.Combine(Path.GetTempPath(), "nbt-tests-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(folder, "config"))
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", Path.Combine(folder, "data"))
         Return folder
     End Function
 
