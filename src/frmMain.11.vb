@@ -357,6 +357,10 @@ Partial Public Class frmMain
             _trayIcon.Dispose()
             _trayIcon = Nothing
         End If
+        If _trayMenu IsNot Nothing Then
+            _trayMenu.Dispose()
+            _trayMenu = Nothing
+        End If
     End Sub
 
     ''' <summary>

@@ -210,7 +210,9 @@ Partial Public Class frmMain
         End If
 
         UpdateStandbyPrevention()
-        RecalculateBatteryRating()
+        ' The dashboard update recalculates the rating itself; a hidden window still needs the
+        ' measured SOH for its history entries.
+        If Not IsUiLiveRefreshAllowed() Then RecalculateBatteryRating()
 
         _lastPowerOnline = m.PowerOnline
         _lastIsDischarging = m.IsDischarging
