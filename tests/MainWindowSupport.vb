@@ -43,7 +43,8 @@ Friend Module MainWindowSupport
 
     ''' <summary>
     ''' Runs the action and answers every modal window that opens meanwhile (message boxes and
-    ''' dialogs): answer reads the window and returns the result that closes it. Waits until
+    ''' dialogs, and windows without a taskbar button such as Mono's printing status window):
+    ''' answer reads the window and returns the result that closes it. Waits until
     ''' expectedDialogs windows were answered; returns what each showed.
     ''' </summary>
     Public Function AnswerDialogs(action As Action, answer As Func(Of Form, DialogResult), Optional expectedDialogs As Integer = 1) As List(Of String)
@@ -52,10 +53,13 @@ Friend Module MainWindowSupport
         Dim watcher As New Timer() With {.Interval = 100}
         AddHandler watcher.Tick, Sub()
                                      For Each frm In Application.OpenForms.Cast(Of Form)().ToList()
-                                         If frm.Modal AndAlso Not answered.Contains(frm) AndAlso frm.Visible Then
+                                         If (frm.Modal OrElse Not frm.ShowInTaskbar) AndAlso Not answered.Contains(frm) AndAlso frm.Visible Then
                                              answered.Add(frm)
                                              shown.Add(DialogText(frm))
-                                             frm.DialogResult = answer(frm)
+                                             ' Closing a window may open the next one at once (Mono's print preview
+                                             ' repaints and shows its error box again). The watcher does not tick
+                                             ' while its own tick runs, so the answer is posted and the tick returns.
+                                             frm.BeginInvoke(Sub() frm.DialogResult = answer(frm))
                                          End If
                                      Next
                                  End Sub
@@ -126,7 +130,15 @@ Friend Module MainWindowSupport
                 instance.SetAttributeValue(parts(0), parts(1))
             Next
         Next
-        doc.Save(dataFile)
+        ' The main window reads the file on a worker thread, and Mono refuses a write while it is open.
+        For attempt = 1 To 20
+            Try
+                doc.Save(dataFile)
+                Return
+            Catch ex As IOException When attempt < 20
+                Threading.Thread.Sleep(50)
+            End Try
+        Next
     End Sub
 
     Public Sub SetOnBattery(dataFile As String)

@@ -303,12 +303,26 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub PrintOverview_OpensThePrintPreview()
+    Public Sub PrintOverview_OpensThePrintPreviewOfTheCapturedWindow()
         _window = ShowMainWindow()
+        Dim previewDocument As Drawing.Printing.PrintDocument = Nothing
+        Dim capturedSize As Drawing.Size
 
-        Dim shown = AnswerDialogs(Sub() ClickAction("btnActionPrintOverview"), Function(dialog) DialogResult.Cancel)
+        ' Without a printer Mono's preview also opens its status window and "No printers are
+        ' installed." boxes, in any order; each is answered as it comes.
+        Dim shown = AnswerDialogs(Sub() ClickAction("btnActionPrintOverview"),
+            Function(dialog)
+                Dim preview = TryCast(dialog, PrintPreviewDialog)
+                If preview IsNot Nothing Then
+                    previewDocument = preview.Document
+                    capturedSize = If(TryCast(GetMember(_window, "_printOverviewBitmap"), Drawing.Bitmap)?.Size, Drawing.Size.Empty)
+                End If
+                Return DialogResult.Cancel
+            End Function)
 
-        Assert.StartsWith("PrintPreviewDialog", shown.Single())
+        Assert.Single(shown, Function(text) text.StartsWith("PrintPreviewDialog"))
+        Assert.NotNull(previewDocument)
+        Assert.Equal(_window.Size, capturedSize)
     End Sub
 
     <Fact>
