@@ -38,6 +38,7 @@ Partial Public Class frmMain
         _colTemp = _red
 
         _fileWriteLock = New Object()
+        _pendingXmlWrites = New Dictionary(Of String, String)()
         ' -1 marks unknown values until the first reading, as the measurement code tests.
         _cachedSocPercent = -1
         _cachedRunTimeMinutes = -1

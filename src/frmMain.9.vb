@@ -126,35 +126,33 @@ Partial Public Class frmMain
         If String.IsNullOrWhiteSpace(filePath) OrElse String.IsNullOrWhiteSpace(xmlText) Then Return
 
         SyncLock _fileWriteLock
-            _pendingBackupPath = filePath
-            _pendingBackupXml = xmlText
+            _pendingXmlWrites(filePath) = xmlText
             ' A worker is already running and will pick up these values, so no second task is
             ' started.
             If _fileWriteBusy Then Return
             _fileWriteBusy = True
         End SyncLock
 
-        ' Writes are coalesced: only the newest path and XML wait, and a single background loop
-        ' writes them, so a backup queued while one is in progress replaces any unwritten one
-        ' instead of queuing behind it.
+        ' Writes are coalesced per file: only the newest XML of each path waits, and a single
+        ' background loop writes them, so a write queued while one is in progress replaces an
+        ' unwritten one of the same file instead of queuing behind it; other files keep theirs.
         Task.Run(Sub()
                      Do
                          Dim currentPath As String = Nothing
                          Dim currentXml As String = Nothing
 
                          SyncLock _fileWriteLock
-                             currentPath = _pendingBackupPath
-                             currentXml = _pendingBackupXml
-                             _pendingBackupPath = Nothing
-                             _pendingBackupXml = Nothing
-
                              ' The busy flag is cleared under the same lock that queuing takes. A
                              ' call arriving after this point starts a new loop, and one arriving
                              ' before it is picked up by this loop.
-                             If String.IsNullOrWhiteSpace(currentPath) OrElse String.IsNullOrWhiteSpace(currentXml) Then
+                             If _pendingXmlWrites.Count = 0 Then
                                  _fileWriteBusy = False
                                  Exit Do
                              End If
+
+                             currentPath = _pendingXmlWrites.Keys.First()
+                             currentXml = _pendingXmlWrites(currentPath)
+                             _pendingXmlWrites.Remove(currentPath)
                          End SyncLock
 
                          ' A failed write is not retried. The loop takes the next pending value,

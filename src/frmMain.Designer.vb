@@ -203,8 +203,7 @@ Partial Class frmMain
     Private _lastHeaderStatusActive As Boolean
     Private _lastChartUpdate As Date
     Private _fileWriteBusy As Boolean
-    Private _pendingBackupXml As String
-    Private _pendingBackupPath As String
+    Private _pendingXmlWrites As Dictionary(Of String, String)
     Private _fileWriteLock As Object
     Private _isClosing As Boolean
     Private _restoreRepaintTimer As System.Windows.Forms.Timer

@@ -30,6 +30,17 @@ Public Class MainWindowTests
         Return XDocument.Load(historyFile).Root.Elements().ToList()
     End Function
 
+    ''' <summary>Whether the storage file holds a backup interval's snapshot with consumed energy.</summary>
+    Private Function HoldsIntervalValues(name As String) As Boolean
+        Try
+            Dim root = XDocument.Load(StorageFile(name)).Root
+            Return root.Attribute("source").Value = "Intervall" AndAlso
+                Decimal.Parse(root.Attribute("consumedWh").Value, CultureInfo.InvariantCulture) > 0D
+        Catch ex As Exception When TypeOf ex Is IOException OrElse TypeOf ex Is Xml.XmlException
+            Return False
+        End Try
+    End Function
+
     Private Sub WriteStorageFile(name As String, root As XElement)
         Directory.CreateDirectory(AppOptions.DefaultStorageFolder)
         root.Save(StorageFile(name))
@@ -86,6 +97,10 @@ Public Class MainWindowTests
         SetOnBattery(_dataFile)
         Assert.True(PumpUntil(Function() Decimal_("_consumedWh") > 0D))
         Assert.True(PumpUntil(Function() File.Exists(StorageFile("AkkuAktiverZyklus.xml"))))
+
+        ' At the backup interval both the session backup and the active cycle are rewritten.
+        SetMember(_window, "_sessionBackupSeconds", CInt(CallMember(_window, "GetBackupIntervalSeconds")) - 1)
+        Assert.True(PumpUntil(Function() HoldsIntervalValues("AkkuSessionBackup.xml") AndAlso HoldsIntervalValues("AkkuAktiverZyklus.xml")))
 
         SetCharge(_dataFile, 40)
         Assert.True(WaitForReading(_window, Function(m) m.SocPercent = 40))
