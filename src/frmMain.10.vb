@@ -121,6 +121,7 @@ Partial Public Class frmMain
             ShowLearningCycleCompletedDialog(resultItem)
 
         Catch ex As Exception
+            SetHeaderStatus("Lernzyklus-Auswertung konnte nicht gespeichert werden: " & ex.Message, False)
         Finally
             ' The flag is cleared even when a step throws, so a later completion is not blocked
             ' for good.

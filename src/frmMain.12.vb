@@ -156,6 +156,8 @@ Partial Public Class frmMain
         End If
 
         TrackMeasurementPause(m)
+        ' Each reading stands for one measurement interval.
+        Dim tickSeconds As Integer = CurrentOptions.MeasurementIntervalSeconds
 
         If m.IsDischarging AndAlso Not _sessionActive Then
             StartDischargeSession(m)
@@ -176,13 +178,13 @@ Partial Public Class frmMain
 
         If m.IsDischarging Then
             AddMeasurementToSession(m)
-            _usageDischargeSeconds += 1
+            _usageDischargeSeconds += tickSeconds
         ElseIf m.IsCharging Then
             AddChargeMeasurement(m)
-            _usageChargeSeconds += 1
+            _usageChargeSeconds += tickSeconds
         Else
             _currentSoc = m.SocPercent
-            If m.PowerOnline AndAlso m.SocPercent >= 100 Then _usageFullBatteryAcSeconds += 1
+            If m.PowerOnline AndAlso m.SocPercent >= 100 Then _usageFullBatteryAcSeconds += tickSeconds
         End If
 
         If m.PowerOnline AndAlso m.SocPercent >= 100 Then
@@ -194,7 +196,7 @@ Partial Public Class frmMain
             _fullChargeSnapshotSaved = False
         End If
 
-        _usageSaveSeconds += 1
+        _usageSaveSeconds += tickSeconds
         If _usageSaveSeconds >= UsageSaveIntervalSeconds Then
             _usageSaveSeconds = 0
             SaveUsageStatistics()
@@ -202,7 +204,7 @@ Partial Public Class frmMain
 
         TrackLearningCycle(m)
 
-        _sessionBackupSeconds += 1
+        _sessionBackupSeconds += tickSeconds
         If _sessionBackupSeconds >= GetBackupIntervalSeconds() Then
             _sessionBackupSeconds = 0
             SaveBackupSnapshot("Intervall")

@@ -23,11 +23,12 @@ Partial Public Class frmMain
         Try
             ' Walk backwards because RemoveAt shifts the later indices down. Only the title and
             ' info labels survive. Removed bars and labels are disposed here because removing a
-            ' control does not dispose it.
+            ' control does not dispose it; the labels' own fonts are released with them.
             For i As Integer = pnlHintAging.Controls.Count - 1 To 0 Step -1
                 Dim ctrl = pnlHintAging.Controls(i)
                 If ctrl IsNot lblAgingTitle AndAlso ctrl IsNot lblAgingInfo Then
                     pnlHintAging.Controls.RemoveAt(i)
+                    If TypeOf ctrl Is Label Then ctrl.Font.Dispose()
                     ctrl.Dispose()
                 End If
             Next

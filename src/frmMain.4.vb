@@ -810,6 +810,7 @@ Partial Public Class frmMain
                                                     If measurement Is Nothing Then
                                                         _pendingLatestMeasurement = Nothing
                                                         ShowNoBatteryFound()
+                                                        If readError IsNot Nothing Then SetHeaderStatus("Akku konnte nicht gelesen werden: " & readError.Message, False)
                                                         Exit Sub
                                                     End If
 

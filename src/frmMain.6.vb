@@ -476,19 +476,21 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Each call counts as one second of discharge. Energy and capacity add value × 1 s / 3600. For
-    ''' example, 15 W adds about 0.00417 Wh and 1.2 A adds 1200/3600 ≈ 0.333 mAh.
+    ''' Each call counts as one measurement interval of discharge. Energy and capacity add value ×
+    ''' interval / 3600. For example, at 1 s 15 W adds about 0.00417 Wh and 1.2 A adds 1200/3600 ≈
+    ''' 0.333 mAh.
     ''' </summary>
     Private Sub AddMeasurementToSession(m As BatteryMeasurement)
-        _sessionSeconds += 1
-        _dischargeStateSeconds += 1
+        Dim tickSeconds As Integer = CurrentOptions.MeasurementIntervalSeconds
+        _sessionSeconds += tickSeconds
+        _dischargeStateSeconds += tickSeconds
         _dischargeStateSamples += 1
         _currentSoc = m.SocPercent
 
         ' Only positive power counts. Zero or negative readings still advance the time and sample
         ' counters, but not the energy, the power average or the peak.
         If m.PowerW > 0D Then
-            _consumedWh += (m.PowerW * 1D) / 3600D
+            _consumedWh += (m.PowerW * tickSeconds) / 3600D
             _dischargePowerSumW += m.PowerW
             _dischargePowerSamples += 1
 
@@ -500,7 +502,7 @@ Partial Public Class frmMain
         ' Current is filtered the same way. The current average therefore divides only by samples
         ' with positive current.
         If m.CurrentA > 0D Then
-            _consumedmAh += ((m.CurrentA * 1000D) * 1D) / 3600D
+            _consumedmAh += ((m.CurrentA * 1000D) * tickSeconds) / 3600D
             _dischargeCurrentSumA += m.CurrentA
             _dischargeCurrentSamples += 1
 

@@ -39,15 +39,16 @@ Partial Public Class frmMain
 			Return
 		End If
 
-		' Laufzeit
-		_sessionSeconds += 1
-		_chargeStateSeconds += 1   ' ← getrennter Ladezähler
+		' Laufzeit: jeder Aufruf steht für ein Messintervall
+		Dim tickSeconds As Integer = CurrentOptions.MeasurementIntervalSeconds
+		_sessionSeconds += tickSeconds
+		_chargeStateSeconds += tickSeconds   ' ← getrennter Ladezähler
 		_chargeStateSamples += 1   ' ← einfache Sampleanzahl im Ladezustand
 
-		' Energie-Wh = P(W) * (1s / 3600)
+		' Energie-Wh = P(W) * (Intervall s / 3600)
 		If m.PowerW > 0 Then
-			' Example: 45 W for one sample adds 45 / 3600 = 0.0125 Wh.
-			_chargedWh += m.PowerW * 1D / 3600D
+			' Example: 45 W for one 1 s sample adds 45 / 3600 = 0.0125 Wh.
+			_chargedWh += m.PowerW * tickSeconds / 3600D
 
 			_chargePowerSumW += m.PowerW
 			' Power averages divide by this counter, not by _chargeStateSamples, because zero or
@@ -57,10 +58,10 @@ Partial Public Class frmMain
 			If m.PowerW > _maxChargePowerW Then _maxChargePowerW = m.PowerW
 		End If
 
-		' Ladungsfluss in mAh = I(A)*1000 * (1s/3600)
+		' Ladungsfluss in mAh = I(A)*1000 * (Intervall s/3600)
 		If m.CurrentA > 0 Then
-			' Example: 2 A for one sample adds 2000 / 3600 ≈ 0.556 mAh.
-			_chargedmAh += (m.CurrentA * 1000D) * 1D / 3600D
+			' Example: 2 A for one 1 s sample adds 2000 / 3600 ≈ 0.556 mAh.
+			_chargedmAh += (m.CurrentA * 1000D) * tickSeconds / 3600D
 
 			_chargeCurrentSumA += m.CurrentA
 			_chargeCurrentSamples += 1

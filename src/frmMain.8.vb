@@ -500,8 +500,8 @@ Partial Public Class frmMain
         End If
 
         Try
-            Using searcher As New ManagementObjectSearcher("root\WMI", "SELECT CurrentTemperature FROM MSAcpi_ThermalZoneTemperature")
-                For Each obj As ManagementObject In searcher.Get()
+            Using searcher As New ManagementObjectSearcher("root\WMI", "SELECT CurrentTemperature FROM MSAcpi_ThermalZoneTemperature"), moc = searcher.Get()
+                For Each obj As ManagementObject In moc
                     Dim raw As Decimal
                     If obj("CurrentTemperature") IsNot Nothing AndAlso Decimal.TryParse(obj("CurrentTemperature").ToString(), raw) Then
                         ' The value is in tenths of a kelvin, for example 3032 gives (3032 − 2732)

@@ -215,8 +215,8 @@ Partial Public Class frmMain
             _cycleLastMode = mode
             _cycleLastUpdateAt = m.TimeStamp
 
-            ' This counts ticks, not wall-clock seconds, against the backup interval.
-            _cycleSaveSeconds += 1
+            ' Each tick adds one measurement interval towards the backup interval.
+            _cycleSaveSeconds += CurrentOptions.MeasurementIntervalSeconds
             If _cycleSaveSeconds >= GetBackupIntervalSeconds() Then
                 _cycleSaveSeconds = 0
                 SaveActiveLearningCycle("AutoBackup")
@@ -244,8 +244,9 @@ Partial Public Class frmMain
 
     Private Sub TrackLearningChargeTick(m As BatteryMeasurement, previousMode As String, previousSoc As Integer)
         Dim deltaSoc As Integer
+        Dim tickSeconds As Integer = CurrentOptions.MeasurementIntervalSeconds
 
-        _cycleChargeSeconds += 1
+        _cycleChargeSeconds += tickSeconds
         _cycleChargeSamples += 1
 
         If previousSoc >= 0 AndAlso String.Equals(previousMode, "Laden", StringComparison.OrdinalIgnoreCase) Then
@@ -259,15 +260,15 @@ Partial Public Class frmMain
         End If
 
         If m.PowerW > 0D Then
-            ' Each tick is counted as one second, so 45 W on one tick adds 45 × 1 / 3600 = 0.0125
-            ' Wh. The same assumption drives the seconds counters.
-            _cycleChargedWh += m.PowerW * 1D / 3600D
+            ' Each tick is counted as one measurement interval, so 45 W on one 1 s tick adds 45 × 1 /
+            ' 3600 = 0.0125 Wh. The same interval drives the seconds counters.
+            _cycleChargedWh += m.PowerW * tickSeconds / 3600D
             _cycleChargePowerSumW += m.PowerW
             If m.PowerW > _cycleMaxChargePowerW Then _cycleMaxChargePowerW = m.PowerW
         End If
 
         If m.CurrentA > 0D Then
-            _cycleChargedmAh += (m.CurrentA * 1000D) * 1D / 3600D
+            _cycleChargedmAh += (m.CurrentA * 1000D) * tickSeconds / 3600D
             _cycleChargeCurrentSumA += m.CurrentA
             If m.CurrentA > _cycleMaxChargeCurrentA Then _cycleMaxChargeCurrentA = m.CurrentA
         End If
@@ -275,8 +276,9 @@ Partial Public Class frmMain
 
     Private Sub TrackLearningDischargeTick(m As BatteryMeasurement, previousMode As String, previousSoc As Integer)
         Dim deltaSoc As Integer
+        Dim tickSeconds As Integer = CurrentOptions.MeasurementIntervalSeconds
 
-        _cycleDischargeSeconds += 1
+        _cycleDischargeSeconds += tickSeconds
         _cycleDischargeSamples += 1
 
         If previousSoc >= 0 AndAlso String.Equals(previousMode, "Entladen", StringComparison.OrdinalIgnoreCase) Then
@@ -289,13 +291,13 @@ Partial Public Class frmMain
         End If
 
         If m.PowerW > 0D Then
-            _cycleDischargedWh += m.PowerW * 1D / 3600D
+            _cycleDischargedWh += m.PowerW * tickSeconds / 3600D
             _cycleDischargePowerSumW += m.PowerW
             If m.PowerW > _cycleMaxDischargePowerW Then _cycleMaxDischargePowerW = m.PowerW
         End If
 
         If m.CurrentA > 0D Then
-            _cycleDischargedmAh += (m.CurrentA * 1000D) * 1D / 3600D
+            _cycleDischargedmAh += (m.CurrentA * 1000D) * tickSeconds / 3600D
             _cycleDischargeCurrentSumA += m.CurrentA
             If m.CurrentA > _cycleMaxDischargeCurrentA Then _cycleMaxDischargeCurrentA = m.CurrentA
         End If

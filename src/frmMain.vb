@@ -343,6 +343,7 @@ Partial Public Class frmMain
             Dim entries = LoadHistoryEntries()
             Dim points As List(Of AgingPoint) = BuildAgingPreviewPoints(entries, GetAgingPreviewBarCount())
             If points.Count >= 3 Then
+                If pnlHintTips.Controls.ContainsKey("lblHistoryHintCount") Then pnlHintTips.Controls("lblHistoryHintCount").Visible = False
                 DrawAgingPreviewBars(points)
             Else
                 ' Below 3 usable points, the tips tab also shows how many points have been
@@ -377,6 +378,7 @@ Partial Public Class frmMain
                 label.SetBounds(24, 252, 580, 24)
                 pnlHintTips.Controls.Add(label)
             End If
+            label.Visible = True
             label.Text = "Akkualterung wird angezeigt, sobald mindestens 3 verwertbare SOH-Werte gespeichert sind. Aktuell: " & currentUsablePoints.ToString() & " / 3"
         Catch ex As Exception
         End Try
@@ -495,8 +497,9 @@ Partial Public Class frmMain
 
 
     ''' <summary>
-    ''' Tries invariant round-trip parsing first, so ISO timestamps keep their offset or UTC
-    ''' kind. A German date such as "03.05.24" is tried second.
+    ''' Tries German round-trip parsing first, so a German date such as "03.05.24" is read as
+    ''' day.month and ISO timestamps keep their offset or UTC kind. The invariant culture is
+    ''' tried second.
     ''' </summary>
     Private Function ReadHistoryTimestamp(item As XElement) As DateTime
         Dim d As Date = Date.MinValue
@@ -509,10 +512,10 @@ Partial Public Class frmMain
                 If element IsNot Nothing Then raw = element.Value
             End If
             If Not String.IsNullOrWhiteSpace(raw) Then
-                If Date.TryParse(raw, Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.RoundtripKind, d) Then
+                If Date.TryParse(raw, Globalization.CultureInfo.GetCultureInfo("de-DE"), Globalization.DateTimeStyles.RoundtripKind, d) Then
                     Return d
                 End If
-                If Date.TryParse(raw, Globalization.CultureInfo.GetCultureInfo("de-DE"), Globalization.DateTimeStyles.None, d) Then
+                If Date.TryParse(raw, Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.RoundtripKind, d) Then
                     Return d
                 End If
             End If

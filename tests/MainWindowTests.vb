@@ -93,9 +93,12 @@ Public Class MainWindowTests
         _window = ShowMainWindow()
         Assert.True(WaitForReading(_window, Function(m) m.PowerOnline))
         Assert.False(CBool(GetMember(_window, "_sessionActive")))
+        ' A new session starts without the charge counted before it.
+        SetMember(_window, "_chargedmAh", 500D)
 
         SetOnBattery(_dataFile)
         Assert.True(PumpUntil(Function() Decimal_("_consumedWh") > 0D))
+        Assert.Equal(0D, Decimal_("_chargedmAh"))
         Assert.True(PumpUntil(Function() File.Exists(StorageFile("AkkuAktiverZyklus.xml"))))
 
         ' At the backup interval both the session backup and the active cycle are rewritten.
@@ -201,10 +204,11 @@ Public Class MainWindowTests
 
     <Fact>
     Public Sub HintTabs_SwitchShowTheSohBars_AndTheLastTabIsRemembered()
+        ' The German date of the middle entry is 10 June, so the measured 91 % is the newest.
         WriteStorageFile("AkkuVerlauf.xml", New XElement("AkkuVerlauf",
             New XElement("Eintrag", New XAttribute("timestamp", "2026-01-10T10:00:00"), New XAttribute("estimatedSohPercent", "97.0")),
-            New XElement("Eintrag", New XAttribute("timestamp", "2026-06-10T10:00:00"), New XAttribute("estimatedSohPercent", "95.5")),
-            New XElement("Eintrag", New XAttribute("timestamp", "2026-12-10T10:00:00"), New XAttribute("measuredSohPercent", "91,0"))))
+            New XElement("Eintrag", New XAttribute("timestamp", "10.06.2026 10:00:00"), New XAttribute("estimatedSohPercent", "95.5")),
+            New XElement("Eintrag", New XAttribute("timestamp", "2026-08-10T10:00:00"), New XAttribute("measuredSohPercent", "91,0"))))
         _window = ShowMainWindow()
 
         Click("btnHintTabAging")
@@ -278,6 +282,15 @@ Public Class MainWindowTests
         Assert.False(StartupManager.IsAutostartRegistered())
         Assert.False(CBool(GetMember(_window, "_trayModeEnabled")))
         Assert.Equal("Einstellungen wurden übernommen", GetMember(_window, "_lastHeaderStatusText"))
+
+        ' Each reading now stands for 3 seconds of the session (10,5 W).
+        Dim samples = CInt(GetMember(_window, "_dischargeStateSamples"))
+        Dim seconds = CInt(GetMember(_window, "_dischargeStateSeconds"))
+        Dim energy = Decimal_("_consumedWh")
+        Assert.True(PumpUntil(Function() CInt(GetMember(_window, "_dischargeStateSamples")) > samples))
+        Dim readings = CInt(GetMember(_window, "_dischargeStateSamples")) - samples
+        Assert.Equal(3 * readings, CInt(GetMember(_window, "_dischargeStateSeconds")) - seconds)
+        Assert.Equal(10.5D * 3D * readings / 3600D, Decimal_("_consumedWh") - energy, 6)
     End Sub
 
     <Fact>
