@@ -96,8 +96,7 @@ Public Class UpdateService
                 .PropertyNameCaseInsensitive = True
             }
 
-            Dim info = JsonSerializer.Deserialize(Of UpdateInfo)(json, options)
-            Return info
+            Return JsonSerializer.Deserialize(Of UpdateInfo)(json, options)
         End Using
     End Function
 

@@ -35,7 +35,7 @@ Partial Public Class frmMain
 
         ' Example: 1800 of 7200 seconds gives 25, shown as "25 %". With no decimals, three equal
         ' parts each show "33 %", so the slices can add up to 99 %.
-        Dim percent As Decimal = (CDec(partSeconds) * 100D) / CDec(totalSeconds)
+        Dim percent As Decimal = (partSeconds * 100D) / totalSeconds
 
         Return percent.ToString("N0", Globalization.CultureInfo.GetCultureInfo("de-DE")) & " %"
 
@@ -600,7 +600,7 @@ Partial Public Class frmMain
             .TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         }
         ' Starting at top - 1 with a height of 26 centres the text on the 24 px badge.
-        hintText.SetBounds(60, top - 1, Math.Max(MaxChartPoints, parent.Width - 84), 26)
+        hintText.SetBounds(60, top - 1, Math.Max(300, parent.Width - 84), 26)
         parent.Controls.Add(hintText)
 
     End Sub

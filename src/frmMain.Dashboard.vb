@@ -35,7 +35,6 @@ Partial Public Class frmMain
         ' exist before the first layout pass.
         lblSubTitle.SetBounds(contentLeft, contentTop + 46, 540, 26)
 
-        '=== 2025 eckiges GUNA Konzept ===
         Dim statusWidth As Integer = 560
         Dim statusHeight As Integer = 62
 
@@ -597,8 +596,8 @@ Partial Public Class frmMain
 
     Private Sub frmMain_Load(sender As Object, e As EventArgs)
         ' Fenstergröße wiederherstellen
-        If My.Settings.Form_Width > 900 Then Me.Width = CInt(My.Settings.Form_Width)
-        If My.Settings.Form_Height > 650 Then Me.Height = CInt(My.Settings.Form_Height)
+        If My.Settings.Form_Width > 900 Then Me.Width = My.Settings.Form_Width
+        If My.Settings.Form_Height > 650 Then Me.Height = My.Settings.Form_Height
 
         LoadNominalDataFromSettings()
         LoadWindowsSoh()

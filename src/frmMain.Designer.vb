@@ -233,7 +233,7 @@ Partial Class frmMain
     Private _isBuilt As Boolean
     Private _uiProcessingBusy As Boolean
 
-    ' Zeigt das Formular dar: Dispose muss ggf. den von Components belegten Arbeitsspeicher bereinigen.
+    'Das Formular überschreibt den Löschvorgang, um die Komponentenliste zu bereinigen.
     <System.Diagnostics.DebuggerNonUserCode()>
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         Try

@@ -69,7 +69,7 @@ Partial Public Class frmMain
 
                 ' For example, with a height of 120 and 85 % SOH, the bar is 102 px. The 3 px
                 ' floor keeps a 0 % bar visible.
-                Dim barHeight As Integer = Math.Max(3, CInt((CDec(maxChartHeight) * sohValue) / 100D))
+                Dim barHeight As Integer = Math.Max(3, CInt((maxChartHeight * sohValue) / 100D))
                 Dim x As Integer = left + i * (barWidth + gap)
                 Dim y As Integer = chartBottom - barHeight
 
@@ -488,7 +488,7 @@ Partial Public Class frmMain
                     Else
                         ' Minutes are rounded with Decimal Math.Round, which defaults to banker's
                         ' rounding. For example, 5430 s is 90.5 min and shows 90.
-                        lblUsageInfo.Text = "Gesamt " & Math.Round(CDec(totalUsageSeconds) / 60D, 0).ToString("N0", CultureInfo.GetCultureInfo("de-DE")) & " min  •  Vollgeladen " & GetUsagePercentText(_usageFullBatteryAcSeconds, totalUsageSeconds) & "  •  Laden " & GetUsagePercentText(_usageChargeSeconds, totalUsageSeconds) & "  •  Akkubetrieb " & GetUsagePercentText(_usageDischargeSeconds, totalUsageSeconds)
+                        lblUsageInfo.Text = "Gesamt " & Math.Round(totalUsageSeconds / 60D, 0).ToString("N0", CultureInfo.GetCultureInfo("de-DE")) & " min  •  Vollgeladen " & GetUsagePercentText(_usageFullBatteryAcSeconds, totalUsageSeconds) & "  •  Laden " & GetUsagePercentText(_usageChargeSeconds, totalUsageSeconds) & "  •  Akkubetrieb " & GetUsagePercentText(_usageDischargeSeconds, totalUsageSeconds)
                     End If
                 End If
 

@@ -68,7 +68,7 @@ Partial Public Class frmMain
     Private Function IsValidForHistory(reason As String) As Boolean
         ' This text must match the reason exactly, ignoring case, to bypass the minimum SoC
         ' change.
-        If String.Equals(reason, "Netzbetrieb bei 100 %", StringComparison.OrdinalIgnoreCase) Then Return True
+        If String.Equals(reason, FullChargeReason, StringComparison.OrdinalIgnoreCase) Then Return True
         Return GetCurrentSocDeltaAbs() >= GetMinSocDeltaForHistory()
     End Function
 
@@ -99,8 +99,8 @@ Partial Public Class frmMain
 
     Private Sub UpdateHeaderOptionText()
         If lblInterval IsNot Nothing Then
-            Dim measureSeconds As Integer = If(_options IsNot Nothing, _options.MeasurementIntervalSeconds, 1)
-            Dim backupSeconds As Integer = If(_options IsNot Nothing, _options.BackupIntervalSeconds, 60)
+            Dim measureSeconds As Integer = If(_options IsNot Nothing, _options.MeasurementIntervalSeconds, MeasurementIntervalSeconds)
+            Dim backupSeconds As Integer = If(_options IsNot Nothing, _options.BackupIntervalSeconds, BackupIntervalSeconds)
             lblInterval.Text = $"Messintervall {measureSeconds} s  •  Backup {backupSeconds} s"
             lblInterval.Visible = False
         End If
@@ -363,7 +363,7 @@ Partial Public Class frmMain
 
     Private Function GetLearningCycleQualityText() As String
         Dim totalSeconds As Integer = _cycleChargeSeconds + _cycleDischargeSeconds
-        ' "Sehr gut" also needs at least 3600 counted ticks across charging and discharging.
+        ' "Sehr gut" also needs at least 3600 counted seconds across charging and discharging.
         If _cycleChargeSocPercent >= 100D AndAlso _cycleDischargeSocPercent >= 100D AndAlso totalSeconds >= 3600 Then
             Return "Sehr gut"
         ElseIf _cycleChargeSocPercent >= 100D AndAlso _cycleDischargeSocPercent >= 100D Then

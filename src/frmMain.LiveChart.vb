@@ -14,19 +14,6 @@ Imports System.ComponentModel
 Partial Public Class frmMain
 	Inherits Form
 
-    ' ====== FIELDS ======
-
-	' --- Predefined line colors for ALL datasets (cannot be changed later unless code edited) ---
-	' Session
-
-
-	' Energieberechnung (seit Start der Messung)
-
-	' gemittelte Laden-Werte
-
-	' Gemittelte Zahlen beim Entladen
-	' Grafiklogik
-
 	''' <summary>
 	''' Addiert die Energie- und Ladewerte für einen laufenden Ladeverlauf.
 	''' </summary>
@@ -355,7 +342,7 @@ Partial Public Class frmMain
 		UpdateHintCardMode()
 	End Sub
 	''' <summary>
-	''' Erfätze den Graph
+	''' Erstellt den Graph
 	''' </summary>
 	''' <remarks></remarks>
 	Private Sub SetupBatteryChart()
@@ -539,7 +526,7 @@ Partial Public Class frmMain
 			If m.SocPercent >= 0 Then
 				AddChartPointSafe(dsSoc, xValue, CDec(m.SocPercent))
 			Else
-				AddChartPointSafe(dsSoc, xValue, CDec(0D))
+				AddChartPointSafe(dsSoc, xValue, 0D)
 			End If
 
 			' Series 2-3: Voltage and Current (SCALE TO CHART)
@@ -551,7 +538,7 @@ Partial Public Class frmMain
 			If m.CpuLoadPercent >= 0 Then
 				AddChartPointSafe(dsCpu, xValue, CDec(m.CpuLoadPercent))
 			Else
-				AddChartPointSafe(dsCpu, xValue, CDec(0D))
+				AddChartPointSafe(dsCpu, xValue, 0D)
 			End If
 
 			' Series 6: Temperature (SCALE AND CONDITIONAL)
@@ -561,7 +548,7 @@ Partial Public Class frmMain
 				' Every series gets a point on every tick, even when the value is missing. This
 				' keeps all six series at the same timestamps and point counts, so trimming and
 				' the X range stay in step.
-				AddChartPointSafe(dsTemp, xValue, CDec(0D))
+				AddChartPointSafe(dsTemp, xValue, 0D)
 			End If
 
 			' Trim old points

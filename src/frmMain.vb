@@ -433,7 +433,7 @@ Partial Public Class frmMain
             ' example, 10 points and maxBars 5 give middleCount 3 and sourceMiddleCount 8. The
             ' picks are 1, 1+CInt(3.5)=5 and 1+7=8, so the kept indices are 0, 1, 5, 8 and 9.
             ' CInt rounds halves to even. Math.Max stops a division by zero when maxBars is 3.
-            Dim idx As Integer = 1 + CInt(CDbl((i - 1) * (sourceMiddleCount - 1)) / CDbl(Math.Max(1, middleCount - 1)))
+            Dim idx As Integer = 1 + CInt((i - 1) * (sourceMiddleCount - 1) / Math.Max(1, middleCount - 1))
             If idx < 1 Then idx = 1
             ' The clamp keeps the last point out of the middle picks, because it is added
             ' separately below.

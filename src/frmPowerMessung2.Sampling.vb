@@ -72,7 +72,7 @@ Partial Public Class frmPowerMessung2
     Private Sub StopStandbyProtection()
         Try
             ' Setting the field to Nothing after Dispose makes a repeated stop a no-op.
-            If _executionState Is Nothing = False Then
+            If _executionState IsNot Nothing Then
                 _executionState.Dispose()
                 _executionState = Nothing
             End If
@@ -91,7 +91,7 @@ Partial Public Class frmPowerMessung2
 
     Private Sub StopCpuStress()
         Try
-            If _cpuStress Is Nothing = False Then
+            If _cpuStress IsNot Nothing Then
                 _cpuStress.Dispose()
                 _cpuStress = Nothing
             End If
@@ -113,7 +113,7 @@ Partial Public Class frmPowerMessung2
 
     Private Sub StopPerformanceCounter()
         Try
-            If _perfCounter Is Nothing = False Then
+            If _perfCounter IsNot Nothing Then
                 _perfCounter.Dispose()
                 _perfCounter = Nothing
             End If
@@ -194,7 +194,7 @@ Partial Public Class frmPowerMessung2
         ' The first valid sample only sets the time base and integrates nothing. Invalid snapshots
         ' return before _lastSampleAt is updated, so the next valid reading is multiplied over the
         ' whole gap.
-        If _lastSampleAt Is Nothing = False Then
+        If _lastSampleAt IsNot Nothing Then
             ' Rectangle rule: the power of this reading is applied to the full interval since the
             ' last sample. For example, 12 W over 60 s adds 12 × 60 / 3600 = 0.2 Wh.
             Dim dtHours As Decimal = CDec((now - _lastSampleAt.Value).TotalSeconds) / 3600D

@@ -409,7 +409,7 @@ Partial Public Class frmPowerMessung2
             ' Example: 87.6 % gives 88.
             Dim rawSoc As Integer = CInt(Math.Max(0D, Math.Min(100D, Math.Round(sohPercent, 0))))
 
-            ' The flag is set before the labels change, so an exception below still leaves the
+            ' The flag is set before the labels change, so an exception below still keeps the
             ' timer from overwriting whatever was already shown.
             _showingFinishedAssessment = True
 

@@ -418,7 +418,7 @@ Partial Public Class frmPowerMessung2
         ' (compared ignoring case) rejects the file.
         If Not String.IsNullOrWhiteSpace(fileArt) AndAlso Not String.Equals(fileArt, PowerTestFileArtGuid, StringComparison.OrdinalIgnoreCase) Then
             errorMessage = "Die Datei gehört nicht zu diesem Power-Test-Format." & Environment.NewLine &
-                           "Erwartete FileArt-GUID: 7C8C351A-5E7B-4E5D-9E8C-9A3E8F71F5A2"
+                           "Erwartete FileArt-GUID: " & PowerTestFileArtGuid
             Return False
         End If
 
