@@ -569,14 +569,14 @@ Partial Public Class frmMain
         If lblRatingValue Is Nothing OrElse lblRatingTrend Is Nothing OrElse lblRatingInfo Is Nothing Then Return
 
         ' The measured SOH takes precedence over the Windows value when rating the battery.
-        Dim smoothedValue As Decimal? = Nothing
+        Dim ratingSohPercent As Decimal? = Nothing
         If MeasuredSohPercent.HasValue Then
-            smoothedValue = MeasuredSohPercent.Value
+            ratingSohPercent = MeasuredSohPercent.Value
         ElseIf WindowsSohPercent.HasValue Then
-            smoothedValue = WindowsSohPercent.Value
+            ratingSohPercent = WindowsSohPercent.Value
         End If
 
-        If Not smoothedValue.HasValue Then
+        If Not ratingSohPercent.HasValue Then
             lblRatingValue.Text = "Akkuzustand: wird ermittelt"
             lblRatingTrend.Text = "Geschätzter SOH: -"
             lblRatingTrend.ForeColor = _muted
@@ -587,10 +587,10 @@ Partial Public Class frmMain
         Dim condition As String
         Dim statusColor As Color
         ' The rating bands are ≥80 % good, ≥60 % medium, and anything below is weak.
-        If smoothedValue.Value >= 80D Then
+        If ratingSohPercent.Value >= 80D Then
             condition = "Akkuzustand: Gut"
             statusColor = _green
-        ElseIf smoothedValue.Value >= 60D Then
+        ElseIf ratingSohPercent.Value >= 60D Then
             condition = "Akkuzustand: Mittel"
             statusColor = _orange
         Else

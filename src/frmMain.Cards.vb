@@ -87,7 +87,7 @@ Partial Public Class frmMain
                     lblDurationValue = DirectCast(card.Controls("lblValue_" & item.Item1), Label)
 
                 Case "cardEstimated"
-                    lblEstimatedWhValue = DirectCast(card.Controls("lblValue_" & item.Item1), Label)
+                    lblMeasuredCapacityValue = DirectCast(card.Controls("lblValue_" & item.Item1), Label)
 
                 Case "cardCpu"
                     lblCpuValue = DirectCast(card.Controls("lblValue_" & item.Item1), Label)
@@ -132,7 +132,7 @@ Partial Public Class frmMain
         lblSessionStartSoc = AddInfoRow(cardSession, "⚑", "Start-SOC:", "-", 54)
         lblSessionCurrentSoc = AddInfoRow(cardSession, "▱", "Aktueller SOC:", "-", 84)
         lblSessionSocUsed = AddInfoRow(cardSession, "◷", "Kap. gemessen:", "0 %", 114)
-        lblSessionLastSample = AddInfoRow(cardSession, "◴", "Kap. geschätzt:", "-", 144)
+        lblSessionEstimatedWh = AddInfoRow(cardSession, "◴", "Kap. geschätzt:", "-", 144)
 
 
         ' -----------------------------------------------------------------
@@ -147,7 +147,7 @@ Partial Public Class frmMain
 
         ' An empty icon text means these rows have no icon and sit 23 px apart.
         lblNominalDesignWh = AddInfoRow(cardNominal, "", "Nennenergie:", "56 Wh", 52)
-        lblNominalFullWh = AddInfoRow(cardNominal, "", "Nennkapazität:", "5,0 Ah", 75)
+        lblNominalCapacityAh = AddInfoRow(cardNominal, "", "Nennkapazität:", "5,0 Ah", 75)
         lblNominalVoltage = AddInfoRow(cardNominal, "", "Nennspannung:", "11,1 V", 98)
 
         btnEditNominal = New Guna.UI2.WinForms.Guna2Button With {

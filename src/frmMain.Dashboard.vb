@@ -25,7 +25,7 @@ Partial Public Class frmMain
         Dim gap As Integer = 16
         Dim headerBottom As Integer = 88
         Dim footerHeight As Integer = 76
-        Dim chartTopGap As Integer = 8
+        Dim chartBottomGap As Integer = 8
 
         If lblTitle IsNot Nothing Then
             lblTitle.SetBounds(contentLeft, contentTop + 8, 520, 40)
@@ -160,11 +160,11 @@ Partial Public Class frmMain
             ' The ring sits 228 px from the card's right edge but not left of x=370. If that
             ' crosses the 28-px right margin it moves to width minus 192, with a floor of 330.
             ' E.g. width 678 gives 450; width 520 gives 330.
-            Dim ratingCenterX As Integer = Math.Max(370, cardRating.Width - 228)
-            If ratingCenterX + prgSoc.Width > cardRating.Width - 28 Then
-                ratingCenterX = Math.Max(330, cardRating.Width - prgSoc.Width - 42)
+            Dim socRingLeft As Integer = Math.Max(370, cardRating.Width - 228)
+            If socRingLeft + prgSoc.Width > cardRating.Width - 28 Then
+                socRingLeft = Math.Max(330, cardRating.Width - prgSoc.Width - 42)
             End If
-            prgSoc.Location = New Point(ratingCenterX, 58)
+            prgSoc.Location = New Point(socRingLeft, 58)
 
             If Not lblSocText Is Nothing Then
                 lblSocText.SetBounds(0, 0, prgSoc.Width, prgSoc.Height)
@@ -174,7 +174,7 @@ Partial Public Class frmMain
 
             ' Used as the width of the left text labels: 48 px less than the ring's x, at least
             ' 230.
-            Dim ratingLeftEnd As Integer = Math.Max(230, ratingCenterX - 48)
+            Dim ratingLeftEnd As Integer = Math.Max(230, socRingLeft - 48)
 
             If Not lblBatteryIdentity Is Nothing Then
                 lblBatteryIdentity.SetBounds(26, 50, ratingLeftEnd, 22)
@@ -199,16 +199,16 @@ Partial Public Class frmMain
 
         Dim metricsTop As Integer = ratingTop + ratingHeight + gap
         Dim sessionHeight As Integer = 176
-        Dim nominalWidth As Integer = 500
+        Dim rightColumnWidth As Integer = 500
         ' The right column is 500 px, or 540 from contentW 1500. If that leaves under 760 px for
         ' metrics it drops to 470. E.g. contentW 1200 leaves 684, so it becomes 470 and metrics
         ' get 714.
-        If contentW >= 1500 Then nominalWidth = 540
-        Dim metricsWidth As Integer = contentW - nominalWidth - gap
+        If contentW >= 1500 Then rightColumnWidth = 540
+        Dim metricsWidth As Integer = contentW - rightColumnWidth - gap
 
         If metricsWidth < 760 Then
-            nominalWidth = 470
-            metricsWidth = contentW - nominalWidth - gap
+            rightColumnWidth = 470
+            metricsWidth = contentW - rightColumnWidth - gap
         End If
 
         ' Messbereich: 4 Spalten, 2 Zeilen.
@@ -257,10 +257,10 @@ Partial Public Class frmMain
         Next
 
         Dim rightColumnLeft As Integer = contentLeft + metricsWidth + gap
-        ' E.g. nominalWidth 500 gives two cards of 242; 470 gives two of 227.
-        Dim nominalCardW As Integer = CInt((nominalWidth - gap) / 2)
-        cardSession.SetBounds(rightColumnLeft, metricsTop, nominalCardW, sessionHeight)
-        cardNominal.SetBounds(rightColumnLeft + nominalCardW + gap, metricsTop, nominalWidth - nominalCardW - gap, sessionHeight)
+        ' E.g. rightColumnWidth 500 gives two cards of 242; 470 gives two of 227.
+        Dim sessionCardW As Integer = CInt((rightColumnWidth - gap) / 2)
+        cardSession.SetBounds(rightColumnLeft, metricsTop, sessionCardW, sessionHeight)
+        cardNominal.SetBounds(rightColumnLeft + sessionCardW + gap, metricsTop, rightColumnWidth - sessionCardW - gap, sessionHeight)
 
         ' Nenndaten-Button bei jedem Resize neu im unteren Bereich platzieren.
         ' Vorher lag der Button durch DPI-Anpassung sichtbar über der CAPACITY-Box.
@@ -272,7 +272,7 @@ Partial Public Class frmMain
         Dim footerTop As Integer = contentTop + contentH - footerHeight
         ' The chart fills the space down to 8 px above the footer. On short windows the 220-px
         ' floor wins over the footer position.
-        Dim chartHeight As Integer = footerTop - chartTop - chartTopGap
+        Dim chartHeight As Integer = footerTop - chartTop - chartBottomGap
         If chartHeight < 220 Then chartHeight = 220
         cardChart.SetBounds(contentLeft, chartTop, contentW, chartHeight)
         LayoutChartControls()
@@ -283,7 +283,7 @@ Partial Public Class frmMain
 
         pnlFooter.SetBounds(contentLeft, footerTop, contentW, footerHeight)
 
-        Dim chartLeft As Control = pnlFooter.Controls("sepFooter")
+        Dim footerSeparator As Control = pnlFooter.Controls("sepFooter")
 
         ' Left block 48 %, separator at 49.5 %, right text from 51 %; e.g. contentW 1400 gives
         ' 672, 693 and 714.
@@ -305,8 +305,8 @@ Partial Public Class frmMain
         ' Unterer Statusbereich hat eine feste Höhe (76 px).
         ' Der dünne Trenner-Label darf deshalb nur eine kleine Inset-Höhe haben,
         ' sonst schiebt er lblCycleFooterHint optisch aus der Karte hinaus.
-        If Not chartLeft Is Nothing Then
-            chartLeft.SetBounds(CInt(contentW * 0.495), 14, 12, footerHeight - 28)
+        If Not footerSeparator Is Nothing Then
+            footerSeparator.SetBounds(CInt(contentW * 0.495), 14, 12, footerHeight - 28)
         End If
 
         If Not lblCycleFooterHint Is Nothing Then
@@ -319,7 +319,7 @@ Partial Public Class frmMain
         UpdateDashboardValues(78, "11,82 V", "1,42 A", "16,8 W", "18,4 Wh", "01:24:00", "0 mAh", "18 %", "41 °C")
     End Sub
 
-    Public Sub UpdateDashboardValues(soc As Integer, voltageText As String, currentText As String, powerText As String, energyText As String, durationText As String, estimatedWhText As String, cpuText As String, tempText As String)
+    Public Sub UpdateDashboardValues(soc As Integer, voltageText As String, currentText As String, powerText As String, energyText As String, durationText As String, measuredCapacityText As String, cpuText As String, tempText As String)
         If Not prgSoc Is Nothing Then
             ' Only the ring is clamped; the label shows soc as passed, so 104 gives a full ring
             ' and "104%".
@@ -350,8 +350,8 @@ Partial Public Class frmMain
             lblDurationValue.Text = durationText
         End If
 
-        If Not lblEstimatedWhValue Is Nothing Then
-            lblEstimatedWhValue.Text = estimatedWhText
+        If Not lblMeasuredCapacityValue Is Nothing Then
+            lblMeasuredCapacityValue.Text = measuredCapacityText
         End If
 
         If Not lblCpuValue Is Nothing Then
@@ -373,8 +373,8 @@ Partial Public Class frmMain
             lblNominalDesignWh.Text = FormatDecimalGerman(nennenergieWh, 0) & " Wh"
         End If
 
-        If Not lblNominalFullWh Is Nothing Then
-            lblNominalFullWh.Text = FormatDecimalGerman(nennkapazitaetAh, 1) & " Ah"
+        If Not lblNominalCapacityAh Is Nothing Then
+            lblNominalCapacityAh.Text = FormatDecimalGerman(nennkapazitaetAh, 1) & " Ah"
         End If
 
         If Not lblNominalVoltage Is Nothing Then
@@ -445,7 +445,7 @@ Partial Public Class frmMain
     Private Function EnsureNominalDataOnStartup() As Boolean
 
         Try
-            If _startupNominalDialogShown Then
+            If _startupNominalHintShown Then
                 Return False
             End If
 
@@ -453,7 +453,7 @@ Partial Public Class frmMain
                 Return False
             End If
 
-            _startupNominalDialogShown = True
+            _startupNominalHintShown = True
 
             SetHeaderStatus("Akku-Nenndaten fehlen – Bewertung eingeschränkt", False)
 
@@ -565,8 +565,8 @@ Partial Public Class frmMain
                 lblNominalDesignWh.Text = "k.A"
             End If
 
-            If Not lblNominalFullWh Is Nothing Then
-                lblNominalFullWh.Text = "k.A"
+            If Not lblNominalCapacityAh Is Nothing Then
+                lblNominalCapacityAh.Text = "k.A"
             End If
 
             If Not lblNominalVoltage Is Nothing Then
@@ -585,8 +585,8 @@ Partial Public Class frmMain
             lblNominalDesignWh.Text = nennenergieWh.ToString("N0", CultureInfo.GetCultureInfo("de-DE")) & " Wh"
         End If
 
-        If Not lblNominalFullWh Is Nothing Then
-            lblNominalFullWh.Text = nennkapazitaetAh.ToString("N1", CultureInfo.GetCultureInfo("de-DE")) & " Ah"
+        If Not lblNominalCapacityAh Is Nothing Then
+            lblNominalCapacityAh.Text = nennkapazitaetAh.ToString("N1", CultureInfo.GetCultureInfo("de-DE")) & " Ah"
         End If
 
         If Not lblNominalVoltage Is Nothing Then

@@ -115,16 +115,16 @@ Partial Class frmMain
     Private lblEnergyValue As Label
     Private lblDurationCaption As Label
     Private lblDurationValue As Label
-    Private lblEstimatedWhValue As Label
+    Private lblMeasuredCapacityValue As Label
     Private lblCpuValue As Label
     Private lblTempValue As Label
     Private lblNominalDesignWh As Label
     Private lblNominalVoltage As Label
-    Private lblNominalFullWh As Label
+    Private lblNominalCapacityAh As Label
     Private lblSessionStartSoc As Label
     Private lblSessionCurrentSoc As Label
     Private lblSessionSocUsed As Label
-    Private lblSessionLastSample As Label
+    Private lblSessionEstimatedWh As Label
     Private lblSessionStatsInfo As Label
     Private _resizeTimer As System.Windows.Forms.Timer
     Private _measurementTimer As System.Windows.Forms.Timer
@@ -216,7 +216,7 @@ Partial Class frmMain
     Private _suppressRestoreAfterHideToTray As Boolean
     Private _startHiddenToTray As Boolean
     Private _trayModeEnabled As Boolean
-    Private _startupNominalDialogShown As Boolean
+    Private _startupNominalHintShown As Boolean
     Private _interruptedSessionDialogShown As Boolean
     Private _temperatureWmiDisabled As Boolean
     Private _temperatureWmiFailureCount As Integer

@@ -85,7 +85,7 @@ Partial Public Class frmMain
                 ' With more than 8 bars, only the first and last get a percent label so
                 ' neighbouring labels do not overlap.
                 If i = 0 OrElse i = points.Count - 1 OrElse points.Count <= 8 Then
-                    Dim pct As New Label() With {
+                    Dim percentLabel As New Label() With {
                         .AutoSize = False,
                         .BackColor = Color.Transparent,
                         .Font = New Font("Segoe UI", 7.0F, FontStyle.Regular),
@@ -102,9 +102,9 @@ Partial Public Class frmMain
                     If labelLeft < left - 8 Then labelLeft = left - 8
                     If labelLeft + labelWidth > left + availableWidth + 8 Then labelLeft = left + availableWidth + 8 - labelWidth
 
-                    pct.SetBounds(labelLeft, Math.Max(2, top - 20), labelWidth, 16)
-                    pnlHintAging.Controls.Add(pct)
-                    pct.BringToFront()
+                    percentLabel.SetBounds(labelLeft, Math.Max(2, top - 20), labelWidth, 16)
+                    pnlHintAging.Controls.Add(percentLabel)
+                    percentLabel.BringToFront()
                 End If
             Next
 

@@ -86,23 +86,23 @@ Partial Public Class frmMain
 		' left unchanged for this sample.
 		If Not IsUiLiveRefreshAllowed() Then Return
 
-		' --- 16: Energie & Status -----------------------------------------
-		Dim energyText As String = "0 mAh"
+		' --- Energie & Status -----------------------------------------
+		Dim measuredCapacityText As String = "0 mAh"
 		Dim captionText As String = "Energie"
-		Dim socOrEnergyWh As String = "0,0 Wh"
+		Dim energyText As String = "0,0 Wh"
 
 		If m.IsDischarging Then
 			captionText = "Entnommene Energie"
-			socOrEnergyWh = _consumedWh.ToString("N1", CultureInfo.GetCultureInfo("de-DE")) & " Wh"
-			energyText = _consumedmAh.ToString("N0", CultureInfo.GetCultureInfo("de-DE")) & " mAh"
+			energyText = _consumedWh.ToString("N1", CultureInfo.GetCultureInfo("de-DE")) & " Wh"
+			measuredCapacityText = _consumedmAh.ToString("N0", CultureInfo.GetCultureInfo("de-DE")) & " mAh"
 		ElseIf m.IsCharging Then
 			captionText = "Eingeladene Energie"
-			socOrEnergyWh = _chargedWh.ToString("N1", CultureInfo.GetCultureInfo("de-DE")) & " Wh"
-			energyText = _chargedmAh.ToString("N0", CultureInfo.GetCultureInfo("de-DE")) & " mAh"
+			energyText = _chargedWh.ToString("N1", CultureInfo.GetCultureInfo("de-DE")) & " Wh"
+			measuredCapacityText = _chargedmAh.ToString("N0", CultureInfo.GetCultureInfo("de-DE")) & " mAh"
 		Else
 			captionText = "Energie"
-			socOrEnergyWh = "0,0 Wh"
-			energyText = "0 mAh"
+			energyText = "0,0 Wh"
+			measuredCapacityText = "0 mAh"
 		End If
 
 		If lblEnergyCaption IsNot Nothing Then
@@ -129,9 +129,9 @@ Partial Public Class frmMain
 					voltageText,
 					currentText,
 					powerText,
-					socOrEnergyWh,
-					FormatDuration(_sessionSeconds),
 					energyText,
+					FormatDuration(_sessionSeconds),
+					measuredCapacityText,
 					cpuText,
 					tempText
 				)

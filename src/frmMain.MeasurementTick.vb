@@ -284,7 +284,7 @@ Partial Public Class frmMain
         lblSessionCurrentSoc.Text = If(m.SocPercent >= 0, m.SocPercent.ToString(culture) & " %", "-")
         lblSessionSocUsed.Text = Math.Max(0, socDeltaPercent).ToString(culture) & " %"
         ' The energy of the covered SOC range, scaled to 100 %.
-        lblSessionLastSample.Text = If(socDeltaPercent > 0 AndAlso energyWh > 0D,
+        lblSessionEstimatedWh.Text = If(socDeltaPercent > 0 AndAlso energyWh > 0D,
             (energyWh * 100D / socDeltaPercent).ToString("N1", culture) & " Wh", "-")
     End Sub
 

@@ -398,13 +398,13 @@ Partial Public Class frmMain
 
         For Each item As XElement In entries
             Dim srcName As String = ""
-            Dim smooth As Decimal = 0D
-            If TryReadSohValue(item, smooth, srcName) AndAlso smooth > 0D Then
-                If smooth > 100D Then smooth = 100D
+            Dim sohValue As Decimal = 0D
+            If TryReadSohValue(item, sohValue, srcName) AndAlso sohValue > 0D Then
+                If sohValue > 100D Then sohValue = 100D
                 Dim ts As Date = ReadHistoryTimestamp(item)
                 result.Add(New AgingPoint() With {
                     .TimeStamp = ts,
-                    .Value = smooth,
+                    .Value = sohValue,
                     .Label = ts.ToString("dd.MM.yy"),
                     .Source = srcName
                 })

@@ -76,8 +76,8 @@ Partial Class frmPowerMessung2
     Friend WithEvents TableLayoutPanel5 As TableLayoutPanel
     Friend WithEvents Label16 As Label
     Friend WithEvents Label17 As Label
-    Friend WithEvents lblResult_entnommene_mAh As Label
-    Friend WithEvents lblResult_entnommene_mAh_Prozent As Label
+    Friend WithEvents lblResult_entnommene_Ah As Label
+    Friend WithEvents lblResult_entnommene_Ah_Prozent As Label
     Friend WithEvents TableLayoutPanel6 As TableLayoutPanel
     Friend WithEvents Label18 As Label
     Friend WithEvents Label19 As Label

@@ -80,8 +80,8 @@ Partial Class frmPowerMessung2
         Me.TableLayoutPanel5 = New System.Windows.Forms.TableLayoutPanel()
         Me.Label16 = New System.Windows.Forms.Label()
         Me.Label17 = New System.Windows.Forms.Label()
-        Me.lblResult_entnommene_mAh = New System.Windows.Forms.Label()
-        Me.lblResult_entnommene_mAh_Prozent = New System.Windows.Forms.Label()
+        Me.lblResult_entnommene_Ah = New System.Windows.Forms.Label()
+        Me.lblResult_entnommene_Ah_Prozent = New System.Windows.Forms.Label()
         Me.TableLayoutPanel4 = New System.Windows.Forms.TableLayoutPanel()
         Me.Label14 = New System.Windows.Forms.Label()
         Me.Label15 = New System.Windows.Forms.Label()
@@ -596,8 +596,8 @@ Partial Class frmPowerMessung2
         Me.TableLayoutPanel5.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
         Me.TableLayoutPanel5.Controls.Add(Me.Label16, 0, 0)
         Me.TableLayoutPanel5.Controls.Add(Me.Label17, 0, 2)
-        Me.TableLayoutPanel5.Controls.Add(Me.lblResult_entnommene_mAh, 0, 1)
-        Me.TableLayoutPanel5.Controls.Add(Me.lblResult_entnommene_mAh_Prozent, 0, 3)
+        Me.TableLayoutPanel5.Controls.Add(Me.lblResult_entnommene_Ah, 0, 1)
+        Me.TableLayoutPanel5.Controls.Add(Me.lblResult_entnommene_Ah_Prozent, 0, 3)
         Me.TableLayoutPanel5.Location = New System.Drawing.Point(354, 51)
         Me.TableLayoutPanel5.Name = "TableLayoutPanel5"
         Me.TableLayoutPanel5.RowCount = 4
@@ -629,27 +629,27 @@ Partial Class frmPowerMessung2
         Me.Label17.TabIndex = 1
         Me.Label17.Text = "Prozentual"
         '
-        'lblResult_entnommene_mAh
+        'lblResult_entnommene_Ah
         '
-        Me.lblResult_entnommene_mAh.AutoSize = True
-        Me.lblResult_entnommene_mAh.Font = New System.Drawing.Font("Segoe UI Semibold", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.lblResult_entnommene_mAh.ForeColor = System.Drawing.Color.Navy
-        Me.lblResult_entnommene_mAh.Location = New System.Drawing.Point(3, 30)
-        Me.lblResult_entnommene_mAh.Name = "lblResult_entnommene_mAh"
-        Me.lblResult_entnommene_mAh.Size = New System.Drawing.Size(83, 32)
-        Me.lblResult_entnommene_mAh.TabIndex = 2
-        Me.lblResult_entnommene_mAh.Text = "0,0 Ah"
+        Me.lblResult_entnommene_Ah.AutoSize = True
+        Me.lblResult_entnommene_Ah.Font = New System.Drawing.Font("Segoe UI Semibold", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblResult_entnommene_Ah.ForeColor = System.Drawing.Color.Navy
+        Me.lblResult_entnommene_Ah.Location = New System.Drawing.Point(3, 30)
+        Me.lblResult_entnommene_Ah.Name = "lblResult_entnommene_Ah"
+        Me.lblResult_entnommene_Ah.Size = New System.Drawing.Size(83, 32)
+        Me.lblResult_entnommene_Ah.TabIndex = 2
+        Me.lblResult_entnommene_Ah.Text = "0,0 Ah"
         '
-        'lblResult_entnommene_mAh_Prozent
+        'lblResult_entnommene_Ah_Prozent
         '
-        Me.lblResult_entnommene_mAh_Prozent.AutoSize = True
-        Me.lblResult_entnommene_mAh_Prozent.Font = New System.Drawing.Font("Segoe UI Semibold", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.lblResult_entnommene_mAh_Prozent.ForeColor = System.Drawing.Color.Navy
-        Me.lblResult_entnommene_mAh_Prozent.Location = New System.Drawing.Point(3, 105)
-        Me.lblResult_entnommene_mAh_Prozent.Name = "lblResult_entnommene_mAh_Prozent"
-        Me.lblResult_entnommene_mAh_Prozent.Size = New System.Drawing.Size(73, 32)
-        Me.lblResult_entnommene_mAh_Prozent.TabIndex = 3
-        Me.lblResult_entnommene_mAh_Prozent.Text = "0,0 %"
+        Me.lblResult_entnommene_Ah_Prozent.AutoSize = True
+        Me.lblResult_entnommene_Ah_Prozent.Font = New System.Drawing.Font("Segoe UI Semibold", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblResult_entnommene_Ah_Prozent.ForeColor = System.Drawing.Color.Navy
+        Me.lblResult_entnommene_Ah_Prozent.Location = New System.Drawing.Point(3, 105)
+        Me.lblResult_entnommene_Ah_Prozent.Name = "lblResult_entnommene_Ah_Prozent"
+        Me.lblResult_entnommene_Ah_Prozent.Size = New System.Drawing.Size(73, 32)
+        Me.lblResult_entnommene_Ah_Prozent.TabIndex = 3
+        Me.lblResult_entnommene_Ah_Prozent.Text = "0,0 %"
         '
         'TableLayoutPanel4
         '

@@ -288,8 +288,8 @@ Partial Public Class frmPowerMessung2
         lblResult_Entladestrom.Text = FormatDecimal(s.CurrentA, 2) & " A"
         lblResult_Watt.Text = FormatDecimal(s.PowerW, 2) & " W"
 
-        lblResult_entnommene_mAh.Text = FormatDecimal(_consumedAh, 2) & " Ah"
-        lblResult_entnommene_mAh_Prozent.Text = FormatPercent(GetCapacityPercent())
+        lblResult_entnommene_Ah.Text = FormatDecimal(_consumedAh, 2) & " Ah"
+        lblResult_entnommene_Ah_Prozent.Text = FormatPercent(GetCapacityPercent())
 
         lblResult_entnommene_Wh.Text = FormatDecimal(_consumedWh, 2) & " Wh"
         lblResult_entnommene_Wh_Prozent.Text = FormatPercent(GetEnergyPercent(_consumedWh))

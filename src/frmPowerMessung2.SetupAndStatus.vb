@@ -232,8 +232,8 @@ Partial Public Class frmPowerMessung2
         lblResult_Akkuspannung.Text = "0,00 V"
         lblResult_Watt.Text = "0,00 W"
         lblResult_Entladestrom.Text = "0,00 A"
-        lblResult_entnommene_mAh.Text = "0,0 Ah"
-        lblResult_entnommene_mAh_Prozent.Text = "0,0 %"
+        lblResult_entnommene_Ah.Text = "0,0 Ah"
+        lblResult_entnommene_Ah_Prozent.Text = "0,0 %"
         lblResult_entnommene_Wh.Text = "0,0 Wh"
         lblResult_entnommene_Wh_Prozent.Text = "0,0 %"
         lblResult_calculierte_Wh.Text = "0,0 Wh"
@@ -407,7 +407,7 @@ Partial Public Class frmPowerMessung2
             Dim ratingColor As Color = GetAssessmentColor(rating)
             ' The progress bar shows SOH, not SOC, rounded and clamped to its 0 to 100 range.
             ' Example: 87.6 % gives 88.
-            Dim rawSoc As Integer = CInt(Math.Max(0D, Math.Min(100D, Math.Round(sohPercent, 0))))
+            Dim sohBarValue As Integer = CInt(Math.Max(0D, Math.Min(100D, Math.Round(sohPercent, 0))))
 
             ' The flag is set before the labels change, so an exception below still keeps the
             ' timer from overwriting whatever was already shown.
@@ -426,7 +426,7 @@ Partial Public Class frmPowerMessung2
             End If
 
             If Guna2ProgressBar_SOC IsNot Nothing Then
-                Guna2ProgressBar_SOC.Value = rawSoc
+                Guna2ProgressBar_SOC.Value = sohBarValue
                 SetSocProgressBarColor(ratingColor)
             End If
 

@@ -215,8 +215,8 @@ Partial Public Class frmPowerMessung2
             ' The table is thinned to at most 25 rows. For example, 60 samples give step 3 and
             ' print indices 0, 3, …, 57 (20 rows). The final sample is therefore not always in the
             ' table.
-            Dim step1 = Math.Max(1, CInt(Math.Ceiling(_samples.Count / 25.0)))
-            For i = 0 To _samples.Count - 1 Step step1
+            Dim rowStep = Math.Max(1, CInt(Math.Ceiling(_samples.Count / 25.0)))
+            For i = 0 To _samples.Count - 1 Step rowStep
                 Dim s = _samples(i)
                 lines.Add(s.Timestamp.ToString("HH:mm:ss", _de) & " | " &
                           s.Seconds.ToString(_de) & " | " &

@@ -260,7 +260,7 @@ Public Class MainWindowTests
         Assert.Equal(7.4D, My.Settings.BatteryNominalAh)
         Assert.Equal(84.4D, My.Settings.BatteryNominalWh)
         Assert.Equal("11,4 V", ControlText(_window, "lblNominalVoltage"))
-        Assert.Equal("7,4 Ah", ControlText(_window, "lblNominalFullWh"))
+        Assert.Equal("7,4 Ah", ControlText(_window, "lblNominalCapacityAh"))
         Assert.Equal("84 Wh", ControlText(_window, "lblNominalDesignWh"))
         My.Settings.Reset()
     End Sub

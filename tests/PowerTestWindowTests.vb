@@ -82,7 +82,7 @@ Public Class PowerTestWindowTests
                 Assert.Equal(VoltagePoints(measured), VoltagePoints(opened))
                 Assert.Equal(measured._htmlPowerAuswertung.Text, opened._htmlPowerAuswertung.Text)
                 For Each name In {"lblResult_Akkuspannung", "lblResult_Watt", "lblResult_Entladestrom",
-                                  "lblResult_entnommene_Wh", "lblResult_entnommene_mAh", "lblRight_SOC",
+                                  "lblResult_entnommene_Wh", "lblResult_entnommene_Ah", "lblRight_SOC",
                                   "lblRight_Entladezeit", "lblRight_AVG_Leistung", "lblRight_Max_Leistung", "cboCPU_Last"}
                     Assert.Equal(measured.Controls.Find(name, True).Single().Text, opened.Controls.Find(name, True).Single().Text)
                 Next
