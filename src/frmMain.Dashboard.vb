@@ -672,17 +672,7 @@ Partial Public Class frmMain
                 RemoveHandler _restoreRepaintTimer.Tick, AddressOf RestoreRepaintTimer_Tick
             End If
 
-            If Not _trayIcon Is Nothing Then
-                _trayIcon.Visible = False
-                RemoveHandler _trayIcon.DoubleClick, AddressOf TrayIcon_DoubleClick
-                _trayIcon.Dispose()
-                _trayIcon = Nothing
-            End If
-
-            If Not _trayMenu Is Nothing Then
-                _trayMenu.Dispose()
-                _trayMenu = Nothing
-            End If
+            DisableTrayModeForCurrentInstance()
 
             _pendingLatestMeasurement = Nothing
         Catch

@@ -355,6 +355,7 @@ Partial Public Class frmMain
         _trayModeEnabled = False
         If _trayIcon IsNot Nothing Then
             _trayIcon.Visible = False
+            RemoveHandler _trayIcon.DoubleClick, AddressOf TrayIcon_DoubleClick
             _trayIcon.Dispose()
             _trayIcon = Nothing
         End If
