@@ -24,14 +24,14 @@ Public Class PowerTestWindowTests
 
         Using form As New frmPowerMessung2()
             StartTest(form, stopSoc:="10%")
-            PumpUntil(Function() VoltagePoints(form) >= 3)
+            Assert.True(PumpUntil(Function() VoltagePoints(form) >= 3, 15))
 
             If stopReason = "Stop-SOC erreicht" Then
                 SetBattery(data, soc:=10, onMains:=False)
             Else
                 SetBattery(data, soc:=80, onMains:=True)
             End If
-            PumpUntil(Function() form.btnPowerStartStop.Text = "Test starten")
+            Assert.True(PumpUntil(Function() form.btnPowerStartStop.Text = "Test starten", 15))
 
             Assert.Equal("beendet", form.lblResult.Text)
             Assert.Contains("Abbruch: <b>" & stopReason & "</b>", form._htmlPowerAuswertung.Text)
@@ -68,7 +68,7 @@ Public Class PowerTestWindowTests
 
         Using measured As New frmPowerMessung2()
             StartTest(measured, stopSoc:="5%")
-            PumpUntil(Function() VoltagePoints(measured) >= 3)
+            Assert.True(PumpUntil(Function() VoltagePoints(measured) >= 3, 15))
             measured.btnPowerStartStop.PerformClick()
             Assert.Contains("Abbruch: <b>Manuell gestoppt</b>", measured._htmlPowerAuswertung.Text)
 
@@ -124,31 +124,12 @@ Public Class PowerTestWindowTests
         Return form.Chart1.Series("Akkuspannung V").Points.Count
     End Function
 
-    ''' <summary>Runs the window's message loop, so its timers tick, until the condition holds.</summary>
-    Private Shared Sub PumpUntil(condition As Func(Of Boolean), Optional seconds As Integer = 15)
-        Dim deadline = DateTime.Now.AddSeconds(seconds)
-        While Not condition()
-            If DateTime.Now > deadline Then Throw New TimeoutException("Die Bedingung wurde nicht erreicht.")
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        End While
-    End Sub
-
     ''' <summary>Sets the charge and mains or battery (discharging at 15 W, 11.4 V) in the data copy.</summary>
     Private Shared Sub SetBattery(dataFile As String, soc As Integer, onMains As Boolean)
-        Dim doc = XDocument.Load(dataFile)
-        For Each status In doc.Descendants("BatteryStatus")
-            status.SetAttributeValue("PowerOnline", If(onMains, "true", "false"))
-            status.SetAttributeValue("Discharging", If(onMains, "false", "true"))
-            status.SetAttributeValue("Charging", If(onMains, "true", "false"))
-            status.SetAttributeValue("DischargeRate", If(onMains, "0", "15000"))
-            status.SetAttributeValue("ChargeRate", If(onMains, "20000", "0"))
-            status.SetAttributeValue("Voltage", "11400")
-        Next
-        For Each battery In doc.Descendants("Win32_Battery")
-            battery.SetAttributeValue("EstimatedChargeRemaining", soc)
-        Next
-        doc.Save(dataFile)
+        EditWmiData(dataFile, "BatteryStatus", "PowerOnline=" & If(onMains, "true", "false"), "Discharging=" & If(onMains, "false", "true"),
+                    "Charging=" & If(onMains, "true", "false"), "DischargeRate=" & If(onMains, "0", "15000"),
+                    "ChargeRate=" & If(onMains, "20000", "0"), "Voltage=11400")
+        SetCharge(dataFile, soc)
     End Sub
 
 End Class
